@@ -55,7 +55,6 @@ Partial Class TestDragColumnForm
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right)
         Me.columnDragDataGrid.CaptionText = "Drag and drop columns!"
-        Me.columnDragDataGrid.DataMember = "DragDrop"
         Me.columnDragDataGrid.HeaderForeColor = System.Drawing.SystemColors.ControlText
         Me.columnDragDataGrid.Location = New System.Drawing.Point(264, 16)
         Me.columnDragDataGrid.Name = "columnDragDataGrid"
