@@ -27,25 +27,24 @@ Public Class TestDragColumnForm
     End Sub
 
     Private Function GetDataTable() As DataTable
-        Dim d As New DataTable("")
-        Dim c As Integer
-        Dim r As DataRow
-        For c = 0 To 7
-            Dim s As String = "column" & c
-            d.Columns.Add(s)
+        Dim table As New DataTable("")
+        Dim index As Integer
+        Dim row As DataRow
+        For index = 0 To 7
+            table.Columns.Add("column" & index)
         Next
-        For c = 0 To 39  ' 40 rows
-            r = d.NewRow()
-            Dim c2 As Integer
-            For c2 = 0 To 7
-                Dim s As String = "column" & c2
+        For index = 0 To 39  ' 40 rows
+            row = table.NewRow()
+            Dim column As Integer
+            For column = 0 To 7
+                Dim columnName As String = "column" & column
                 ' Each cell holds its column's name, so all forty rows read column0 to
                 ' column7, and a moved column stays recognisable by its text.
-                r(s) = s
+                row(columnName) = columnName
             Next
-            d.Rows.Add(r)
+            table.Rows.Add(row)
         Next
-        Return d
+        Return table
     End Function
 
     Private Sub radShowColumnWhileDragging_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radShowColumnWhileDragging.CheckedChanged
