@@ -19,8 +19,8 @@ Partial Class TestDragColumnForm
     ''' </summary>
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If (Not (components) Is Nothing) Then
-                CType(components, IDisposable).Dispose()
+            If Not components Is Nothing Then
+                components.Dispose()
             End If
         End If
         MyBase.Dispose(Disposing)
